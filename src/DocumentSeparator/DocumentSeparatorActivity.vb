@@ -282,7 +282,7 @@ Namespace DocumentSeparator
             Return newDocEntry
         End Function
 
-        Private Function RegexMatch(ByVal text As String, ByVal options As PatternMatchOptions) As Boolean
+        Friend Shared Function RegexMatch(ByVal text As String, ByVal options As PatternMatchOptions) As Boolean
             Dim myRegexOptions As Integer = 0
             Dim returnMatch As String = ""
             Dim didMatch As Boolean = False
