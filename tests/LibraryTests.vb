@@ -25,7 +25,15 @@ Public Class LibraryTests
     End Sub
 
     <Fact>
-    Public Sub CreateLicenseStoresTheBuiltInCodeWhenNoneIsStored()
+    Public Sub CreateLicenseReadsTheFileBesideTheAssemblyElseTheRegistry()
+        Dim licenseFile = IO.Path.Combine(IO.Path.GetDirectoryName(New Uri(GetType(ObjectSerializer).Assembly.CodeBase).LocalPath), "activity.license")
+        IO.File.WriteAllText(licenseFile, "FILE-CODE")
+        Try
+            Assert.Equal("FILE-CODE", LicenseModule.CreateLicense().LicenseCode)
+        Finally
+            IO.File.Delete(licenseFile)
+        End Try
+
         LicenseModule.CreateLicense().Remove()
         Dim created = LicenseModule.CreateLicense()
         Dim stored As New CryptoLicense With {.ValidationKey = created.ValidationKey, .StorageMode = LicenseStorageMode.ToRegistry}
