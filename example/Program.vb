@@ -116,9 +116,10 @@ Public Module Program
     ''' settings published to a new activity, and the workflow started on that document.
     ''' </summary>
     Public Function RunOnNewDocument(proxy As DocumentSeparatorActivityProxy, pageTexts As IEnumerable(Of String)) As WorkflowRun
+        Const documentName As String = "Scanned Batch"
         Dim result As New WorkflowRun()
         Dim root = CType(Entry.GetEntryInfo(1, result.Session), FolderInfo)
-        result.Source = Document.GetDocumentInfo(Document.Create(root, "Scanned Batch", EntryNameOption.AutoRename, result.Session), result.Session)
+        result.Source = Document.GetDocumentInfo(Document.Create(root, documentName, EntryNameOption.AutoRename, result.Session), result.Session)
         For Each pageText In pageTexts
             result.Source.AppendPage(pageText)
         Next
@@ -126,7 +127,7 @@ Public Module Program
         Dim repository = result.Session.Repository
         Dim source = result.Source
         result.Context = New ActivityExecutionContext(repository, New EntryInformation82(source.Path, source.Id, repository.Name, repository.GetServer().Name, source.Uuid))
-        result.Context.Tokens("Entry Name") = "Scanned Batch"
+        result.Context.Tokens("Entry Name") = documentName
         result.Status = result.Context.ExecuteActivity(result.Activity)
         Return result
     End Function
