@@ -27,10 +27,11 @@ Public Class LicenseDialog
         If args.Name.Contains("LogicNP.CryptoLicensing") Then
             For Each s As String In Assembly.GetExecutingAssembly().GetManifestResourceNames()
                 If (s.EndsWith("LogicNP.CryptoLicensing.dll")) Then
-                    Dim resourceStream As Stream = Assembly.GetExecutingAssembly().GetManifestResourceStream(s)
-                    Dim block() As Byte = New Byte(CInt(resourceStream.Length)) {}
-                    resourceStream.Read(block, 0, block.Length)
-                    Return System.Reflection.Assembly.Load(block)
+                    Using resourceStream As Stream = Assembly.GetExecutingAssembly().GetManifestResourceStream(s)
+                        Dim block() As Byte = New Byte(CInt(resourceStream.Length)) {}
+                        resourceStream.Read(block, 0, block.Length)
+                        Return System.Reflection.Assembly.Load(block)
+                    End Using
                 End If
             Next
         End If

@@ -1,5 +1,3 @@
-Imports System.Text.RegularExpressions
-
 ''' <summary>
 ''' Edits the separator pattern settings, and tests a sample page text against them with the
 ''' activity's own matching rules.
@@ -36,9 +34,7 @@ Public Class RegexDialog
 
     Private Sub btnTest_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTest.Click
         Try
-            ' RegexMatch reads an invalid pattern as no match, so the pattern is checked first to
-            ' show why.
-            Dim pattern As New Regex(txtPattern.Text)
+            ' RegexMatch throws on an invalid pattern, and the message box shows why.
             If DocumentSeparator.DocumentSeparatorActivity.RegexMatch(txtTestInput.Text, Options) Then
                 lblResult.Text = "Match: this text would be taken as a separator page."
             Else

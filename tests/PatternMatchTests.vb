@@ -49,7 +49,7 @@ Public Class PatternMatchTests
         Assert.False(match("abc", "x*", True, 0))
         Assert.False(match("abc", "x*", True, 1))
         Assert.True(match("abc", "x*", True, 2))
-        Assert.False(match("abc", "(", True, 0))
+        Assert.ThrowsAny(Of ArgumentException)(Function() match("abc", "(", True, 0))
     End Sub
 
 End Class

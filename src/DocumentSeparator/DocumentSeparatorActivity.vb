@@ -69,10 +69,11 @@ Namespace DocumentSeparator
                 Dim filename As String
                 For Each filename In files
                     If filename.EndsWith("LogicNP.CryptoLicensing.dll") Then
-                        Dim resourceStream As IO.Stream = Assembly.GetExecutingAssembly().GetManifestResourceStream(filename)
-                        Dim buf(CInt(resourceStream.Length)) As Byte
-                        resourceStream.Read(buf, 0, buf.Length)
-                        Return System.Reflection.Assembly.Load(buf)
+                        Using resourceStream As IO.Stream = Assembly.GetExecutingAssembly().GetManifestResourceStream(filename)
+                            Dim buf(CInt(resourceStream.Length)) As Byte
+                            resourceStream.Read(buf, 0, buf.Length)
+                            Return System.Reflection.Assembly.Load(buf)
+                        End Using
                     End If
                 Next
             End If
@@ -196,50 +197,56 @@ Namespace DocumentSeparator
                     ' collect the pages of the next output document.
                     docPages.Clear()
 
-                    For Each docPage As PageInfo In docInfo.GetPageInfos
-                        Dim pageText As String = docPage.ReadTextPagePart().ReadToEnd()
-                        If RegexMatch(pageText, patternMatchOps) Then
-                            ' A matching page when PageOptions is none of the three values is
-                            ' dropped without causing a split.
-                            Select Case (PageOptions)
-                                Case "remove"
-                                    ' Page 1 has no pages before it, so matching there creates no
-                                    ' document.
-                                    If docPage.PageNumber > 1 Then
+                    Try
+                        For Each docPage As PageInfo In docInfo.GetPageInfos
+                            Dim pageText As String
+                            Using pageReader As TextReader = docPage.ReadTextPagePart()
+                                pageText = pageReader.ReadToEnd()
+                            End Using
+                            If RegexMatch(pageText, patternMatchOps) Then
+                                ' A matching page when PageOptions is none of the three values is
+                                ' dropped without causing a split.
+                                Select Case (PageOptions)
+                                    Case "remove"
+                                        ' A separator with no pages before it (page 1, or right after
+                                        ' another separator) creates no document.
+                                        If docPages.Count > 0 Then
+                                            EntryStringColl.Add(MovePages(docName, docInfo, parentFolder, docPages, connection))
+                                            docPages.Clear()
+                                        End If
+                                    Case "keepfirst"
+                                        ' The first separator joins the pages before it. Example:
+                                        ' pages 1-2 plain, 3 separator, 4 plain, 5 separator, 6 plain
+                                        ' gives [1,2,3,4] and [5,6].
+                                        If sepPageFound Then
+                                            EntryStringColl.Add(MovePages(docName, docInfo, parentFolder, docPages, connection))
+                                            docPages.Clear()
+                                            docPages.AddPage(docPage.PageNumber)
+                                        Else
+                                            docPages.AddPage(docPage.PageNumber)
+                                            sepPageFound = True
+                                        End If
+                                    Case "keeplast"
+                                        ' The separator closes its document. Example: pages 1, 2
+                                        ' separator, 3 gives [1,2] and [3].
+                                        docPages.AddPage(docPage.PageNumber)
                                         EntryStringColl.Add(MovePages(docName, docInfo, parentFolder, docPages, connection))
                                         docPages.Clear()
-                                    End If
-                                Case "keepfirst"
-                                    ' The first separator joins the pages before it. Example:
-                                    ' pages 1-2 plain, 3 separator, 4 plain, 5 separator, 6 plain
-                                    ' gives [1,2,3,4] and [5,6].
-                                    If sepPageFound Then
-                                        EntryStringColl.Add(MovePages(docName, docInfo, parentFolder, docPages, connection))
-                                        docPages.Clear()
-                                        docPages.AddPage(docPage.PageNumber)
-                                    Else
-                                        docPages.AddPage(docPage.PageNumber)
-                                        sepPageFound = True
-                                    End If
-                                Case "keeplast"
-                                    ' The separator closes its document. Example: pages 1, 2
-                                    ' separator, 3 gives [1,2] and [3].
-                                    docPages.AddPage(docPage.PageNumber)
-                                    EntryStringColl.Add(MovePages(docName, docInfo, parentFolder, docPages, connection))
-                                    docPages.Clear()
-                            End Select
-                        Else
-                            docPages.AddPage(docPage.PageNumber)
+                                End Select
+                            Else
+                                docPages.AddPage(docPage.PageNumber)
+                            End If
+                        Next
+
+                        ' Pages after the last cut form the final document; when none remain, no empty
+                        ' document is made.
+                        If docPages.Count > 0 Then
+                            EntryStringColl.Add(MovePages(docName, docInfo, parentFolder, docPages, connection))
                         End If
-                    Next
 
-                    ' Pages after the last cut form the final document; when none remain, no empty
-                    ' document is made.
-                    If docPages.Count > 0 Then
-                        EntryStringColl.Add(MovePages(docName, docInfo, parentFolder, docPages, connection))
-                    End If
-
-                    docInfo.Unlock()
+                    Finally
+                        docInfo.Unlock()
+                    End Try
                     EntryList = EntryStringColl
                     ReturnMessage = ""
                     Success = True
@@ -279,6 +286,7 @@ Namespace DocumentSeparator
             ' Pages are written starting at page 1 of the new document.
             vSourceDoc.CopyPagesTo(vPageSet, newDoc, 1)
             Dim newDocEntry As EntryInformation82 = New EntryInformation82(newDoc.Path, newDoc.Id, newDoc.Session.Repository.Name, newDoc.Session.Repository.GetServer.Name, newDoc.Uuid)
+            newDoc.Dispose()
             Return newDocEntry
         End Function
 
@@ -325,7 +333,8 @@ Namespace DocumentSeparator
                     didMatch = False
                 End If
             Catch ex As Exception
-
+                ' An invalid pattern is an error for the caller, not a page that does not match.
+                Throw
             End Try
 
             patternRegex = Nothing
