@@ -55,7 +55,7 @@ Namespace DocumentSeparator
         End Property
 #End Region
 
-        Private _newDocumentRootName As String = String.Empty
+        Private _newDocumentName As String = String.Empty
         Private _patternMatchOptions As Object = String.Empty
         Private _pageOptions As Object = "remove"
 
@@ -89,10 +89,10 @@ Namespace DocumentSeparator
 
         Public Property NewDocumentName() As String
             Get
-                Return _newDocumentRootName
+                Return _newDocumentName
             End Get
             Set(ByVal value As String)
-                _newDocumentRootName = value
+                _newDocumentName = value
             End Set
         End Property
 
@@ -153,7 +153,7 @@ Namespace DocumentSeparator
 
         Protected Overrides Function Execute(ByVal executionContext As ActivityExecutionContext) As ActivityExecutionStatus
             Using connWrapper As Laserfiche.Custom.Activities.ConnectionWrapper = executionContext.OpenConnectionRA91()
-                Dim connection As Session = DirectCast(connWrapper.Connection, Session)
+                Dim connection As Session = connWrapper.Connection
 
                 'get Entry from token Id
                 Dim entryID As Integer = GetEntryInformation(executionContext).Id
@@ -175,8 +175,8 @@ Namespace DocumentSeparator
 
                     Dim docInfo As DocumentInfo = DirectCast(sourceDoc, DocumentInfo)
                     Dim parentFolder As FolderInfo = docInfo.GetParentFolder()
-                    Dim docPages As PageSet = CType(docInfo.AllPages, PageSet)
-                    Dim EntryStringColl As EntryInformationCollection = New EntryInformationCollection()
+                    Dim docPages As PageSet = docInfo.AllPages
+                    Dim newEntries As EntryInformationCollection = New EntryInformationCollection()
                     Dim sepPageFound As Boolean = False
                     Dim docName As String
 
@@ -185,7 +185,7 @@ Namespace DocumentSeparator
                     End If
 
                     'resolve any variables in text and get document name
-                    If NewDocumentName.Contains(Chr(37)) Then
+                    If NewDocumentName.Contains("%") Then
                         docName = Me.ResolveTokensInText(executionContext, NewDocumentName)
                     Else
                         docName = NewDocumentName
@@ -211,7 +211,7 @@ Namespace DocumentSeparator
                                         ' A separator with no pages before it (page 1, or right after
                                         ' another separator) creates no document.
                                         If docPages.Count > 0 Then
-                                            EntryStringColl.Add(MovePages(docName, docInfo, parentFolder, docPages, connection))
+                                            newEntries.Add(MovePages(docName, docInfo, parentFolder, docPages, connection))
                                             docPages.Clear()
                                         End If
                                     Case "keepfirst"
@@ -219,7 +219,7 @@ Namespace DocumentSeparator
                                         ' pages 1-2 plain, 3 separator, 4 plain, 5 separator, 6 plain
                                         ' gives [1,2,3,4] and [5,6].
                                         If sepPageFound Then
-                                            EntryStringColl.Add(MovePages(docName, docInfo, parentFolder, docPages, connection))
+                                            newEntries.Add(MovePages(docName, docInfo, parentFolder, docPages, connection))
                                             docPages.Clear()
                                             docPages.AddPage(docPage.PageNumber)
                                         Else
@@ -230,7 +230,7 @@ Namespace DocumentSeparator
                                         ' The separator closes its document. Example: pages 1, 2
                                         ' separator, 3 gives [1,2] and [3].
                                         docPages.AddPage(docPage.PageNumber)
-                                        EntryStringColl.Add(MovePages(docName, docInfo, parentFolder, docPages, connection))
+                                        newEntries.Add(MovePages(docName, docInfo, parentFolder, docPages, connection))
                                         docPages.Clear()
                                 End Select
                             Else
@@ -241,13 +241,13 @@ Namespace DocumentSeparator
                         ' Pages after the last cut form the final document; when none remain, no empty
                         ' document is made.
                         If docPages.Count > 0 Then
-                            EntryStringColl.Add(MovePages(docName, docInfo, parentFolder, docPages, connection))
+                            newEntries.Add(MovePages(docName, docInfo, parentFolder, docPages, connection))
                         End If
 
                     Finally
                         docInfo.Unlock()
                     End Try
-                    EntryList = EntryStringColl
+                    EntryList = newEntries
                     ReturnMessage = ""
                     Success = True
 
@@ -327,7 +327,7 @@ Namespace DocumentSeparator
                         matches = Nothing
                 End Select
 
-                If ((returnMatch.Length > 0) = True) Then
+                If returnMatch.Length > 0 Then
                     didMatch = True
                 Else
                     didMatch = False
