@@ -53,9 +53,9 @@ Public Class DocumentSeparatorActivityProxy
         Set(value As String)
             ' Change notifications are raised only when the value really differs, so assigning the
             ' same value again does not notify the designer.
-            If Not Object.Equals(_newDocumentName, value) Then
-                Dim oldValue = _newDocumentName
-                _newDocumentName = value
+            If Not Object.Equals(_NewDocumentName, value) Then
+                Dim oldValue = _NewDocumentName
+                _NewDocumentName = value
                 OnPropertyChanged(NewDocumentNamePropertyName, oldValue, value)
             End If
         End Set
@@ -332,7 +332,7 @@ Public Class DocumentSeparatorActivityProxy
         MyBase.WriteProperties(writer)
         Laserfiche.Workflow.ComponentModel.PropertySerializer.Serialize(Of String)(NewDocumentName, writer, NewDocumentNamePropertyName)
         Laserfiche.Workflow.ComponentModel.PropertySerializer.Serialize(Of Object)(Me.PatternMatchOptions, writer, PatternMatchOptionsPropertyName)
-        laserfiche.Workflow.ComponentModel.PropertySerializer.Serialize(Of Object)(PageOptions, writer, PageOptionsPropertyName)
+        Laserfiche.Workflow.ComponentModel.PropertySerializer.Serialize(Of Object)(PageOptions, writer, PageOptionsPropertyName)
         Laserfiche.Workflow.ComponentModel.PropertySerializer.Serialize(Of Boolean)(Success, writer, SuccessPropertyName)
         Laserfiche.Workflow.ComponentModel.PropertySerializer.Serialize(Of String)(ReturnMessage, writer, ReturnMessagePropertyName)
         Laserfiche.Workflow.ComponentModel.PropertySerializer.Serialize(Of Object)(Me.LicenseDialog, writer, LicenseDialogPropertyName)
@@ -375,9 +375,9 @@ Public Class DocumentSeparatorActivityProxy
     Protected Overridable Sub ValidateProperty_PatternMatchOptions(ByVal collection As Laserfiche.Workflow.ComponentModel.IValidationErrorCollection)
         ' Only PatternText is checked, so any other fields of the pattern options are accepted as
         ' they are.
-        Dim proxy As PatternMatchOptions = ObjectSerializer.Deserialize(Of PatternMatchOptions)(CStr(Me.PatternMatchOptions))
+        Dim patternMatchOps As PatternMatchOptions = ObjectSerializer.Deserialize(Of PatternMatchOptions)(CStr(Me.PatternMatchOptions))
 
-        If String.IsNullOrEmpty(proxy.PatternText) Then
+        If String.IsNullOrEmpty(patternMatchOps.PatternText) Then
             collection.AddError("The pattern matching options are not set.")
         End If
 
