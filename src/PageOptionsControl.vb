@@ -20,7 +20,7 @@ Public Class PageOptionsControl
     End Sub
 
     ''' <summary>
-    ''' Initial the control when user chooses property in ware.
+    ''' Initializes the control when the user chooses the property in the designer.
     ''' </summary>
     Public Overrides Sub Load()
         MyBase.Load()

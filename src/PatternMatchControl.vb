@@ -70,15 +70,15 @@ Public Class PatternMatchControl
             Laserfiche.UI.LfMessageBox.Show(ex.Message, "Error", Laserfiche.UI.LfMessageBoxConfiguration.OK)
         End Try
     End Sub
-    Private Sub btnSetup_Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles SetupLabel.Click
+    Private Sub SetupLabel_Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles SetupLabel.Click
         EditProperty()
     End Sub
 
-    Private Sub lblSetup_MouseEnter(ByVal sender As System.Object, ByVal e As EventArgs) Handles SetupLabel.MouseEnter
+    Private Sub SetupLabel_MouseEnter(ByVal sender As System.Object, ByVal e As EventArgs) Handles SetupLabel.MouseEnter
         SetupLabel.BackColor = Color.FromArgb(184, 209, 248)
     End Sub
 
-    Private Sub lblSetup_MouseLeave(ByVal sender As System.Object, ByVal e As EventArgs) Handles SetupLabel.MouseLeave
+    Private Sub SetupLabel_MouseLeave(ByVal sender As System.Object, ByVal e As EventArgs) Handles SetupLabel.MouseLeave
         SetupLabel.BackColor = Color.FromArgb(219, 235, 253)
     End Sub
 End Class
